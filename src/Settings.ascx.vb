@@ -120,6 +120,8 @@ Public Class Settings
                 .ControlToLoad = ddControlToLoad.SelectedValue
                 .UpdateSettings()
             End With
+            ' The view caches each module's settings; drop this module's entry so it reads the new ones.
+            Cache.Remove("Settings4Module" + CType(ModuleId, String) + "inPortal" + CType(PortalId, String))
         Catch exc As Exception
             DotNetNuke.Services.Exceptions.Exceptions.ProcessModuleLoadException(Me, exc)
         End Try

@@ -20,19 +20,19 @@ Public Class Shortlist
         Try
             ' CSS display keywords, so remarks are hidden unless enabled.
             ShowRemarks = "none"
-            If Settings.ShowRemarks Then ShowRemarks = "block"
+            If AddonSettings.ShowRemarks Then ShowRemarks = "block"
 
             If (Not IsPostBack) Then
                 ' A page size of zero or less turns paging off.
-                If Settings.PageSize < 1 Then
+                If AddonSettings.PageSize < 1 Then
                     dgFiles.AllowPaging = False
                 Else
-                    dgFiles.PageSize = Settings.PageSize
+                    dgFiles.PageSize = AddonSettings.PageSize
                 End If
 
 
                 'LOADING ITEMS FROM SHORTLIST COLLECTION
-                ShowCollection(Settings.RootId)
+                ShowCollection(AddonSettings.BaseRootId)
 
             End If
 
@@ -57,7 +57,7 @@ Public Class Shortlist
         ' entry is empty and CInt gives page 0.
         ViewState("PageIndex") = e.NewPageIndex
         dgFiles.Controls.Clear()
-        ShowCollection(Settings.RootId)
+        ShowCollection(AddonSettings.BaseRootId)
 
     End Sub
 
@@ -74,7 +74,7 @@ Public Class Shortlist
         dvFiles.RowFilter = "(IsCollection=0)"
         Try
             ' An invalid sort expression throws, so the view falls back to sorting by Title.
-            dvFiles.Sort = Settings.Sort
+            dvFiles.Sort = AddonSettings.Sort
         Catch ex As Exception
             dvFiles.Sort = "Title"
         End Try

@@ -11,8 +11,8 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub SavedSettingsReachTheView()
-        Assert.DoesNotContain("Contract", _site.Open("20"))
-        _site.Save(20, "ddRootSelect", "1", "txtPageSize", "5")
+        Assert.DoesNotContain("<table", _site.Open("20"))
+        _site.Save(20, "ddRootSelect", "1")
         Assert.Contains("Contract", _site.Open("20"))
     End Sub
 

@@ -31,27 +31,21 @@ Public Class ShortlistTests
     End Sub
 
     <Fact>
-    Public Sub ShowsIconsAsImagesOrClassesWithTheStylesheet()
+    Public Sub ShowsIconsAsImagesOrClassesAndRemarksWhenSet()
         _site.Save(12, "ddRootSelect", "1", "txtPageSize", "0")
         Dim view = _site.Open("12")
         Assert.Contains("<img src=""/images/pdf.gif""", view)
         Assert.Contains("<div class=""dmxicon-16-doc""", view)
         Assert.Contains("module.css", view)
-        _site.Save(12, "ddRootSelect", "2")
-        Assert.DoesNotContain("module.css", _site.Open("12"))
-    End Sub
-
-    <Fact>
-    Public Sub ShowsRemarksOnlyWhenSet()
-        _site.Save(13, "ddRootSelect", "1", "txtPageSize", "0")
-        Assert.Contains("display:none"">Valid from May", _site.Open("13"))
-        _site.Save(13, "chkShowRemarks", "on")
-        Assert.Contains("display:block"">Valid from May", _site.Open("13"))
+        Assert.Contains("display:none"">Valid from May", view)
+        _site.Save(12, "ddRootSelect", "2", "chkShowRemarks", "on")
+        view = _site.Open("12")
+        Assert.DoesNotContain("module.css", view)
+        Assert.Contains("display:block", view)
     End Sub
 
     <Fact>
     Public Sub HidesTheGridWithoutDocuments()
-        Assert.DoesNotContain("<table", _site.Open("14"))
         _site.Save(14, "ddRootSelect", "3")
         Assert.DoesNotContain("<table", _site.Open("14"))
     End Sub

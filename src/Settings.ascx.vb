@@ -71,7 +71,7 @@ Public Class Settings
                 ddRootSelect.DataBind()
 
                 Dim moduleDirectory As New System.IO.DirectoryInfo(Server.MapPath(ResolveUrl("~/DesktopModules/Welnovel/DMX/Addons/ShortList/")))
-                Dim controlList As System.IO.FileInfo() = moduleDirectory.GetFiles(("*" + ".ascx"))
+                Dim controlList As System.IO.FileInfo() = moduleDirectory.GetFiles("*.ascx")
                 ddControlToLoad.DataSource = controlList
                 ddControlToLoad.DataBind()
 

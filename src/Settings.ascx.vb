@@ -121,7 +121,7 @@ Public Class Settings
                 .UpdateSettings()
             End With
             ' The view caches each module's settings; drop this module's entry so it reads the new ones.
-            Cache.Remove("Settings4Module" + CType(ModuleId, String) + "inPortal" + CType(PortalId, String))
+            Cache.Remove(PortalModuleBase.SettingsCacheKey(ModuleId, PortalId))
         Catch exc As Exception
             DotNetNuke.Services.Exceptions.Exceptions.ProcessModuleLoadException(Me, exc)
         End Try

@@ -8,11 +8,15 @@ Namespace Controls
 
         Private _settings As ModuleSettings
 
+        ' Example: module 5 in portal 0 gives "Settings4Module5inPortal0".
+        Public Shared Function SettingsCacheKey(ByVal moduleId As Integer, ByVal portalId As Integer) As String
+            Return "Settings4Module" + CType(moduleId, String) + "inPortal" + CType(portalId, String)
+        End Function
+
         Public Property AddonSettings() As ModuleSettings
             Get
                 If _settings Is Nothing Then
-                    ' Example: module 5 in portal 0 gives "Settings4Module5inPortal0".
-                    Dim key As String = "Settings4Module" + CType(ModuleId, String) + "inPortal" + CType(PortalId, String)
+                    Dim key As String = SettingsCacheKey(ModuleId, PortalId)
                     Try
                         ' A cached entry of another type throws here; the error is ignored and
                         ' fresh settings are built below.
